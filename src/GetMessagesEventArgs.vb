@@ -3,7 +3,6 @@
 ''' Vehicles.
 ''' </summary>
 <Microsoft.VisualBasic.ComClass(GetMessagesEventArgs.ClassId, GetMessagesEventArgs.InterfaceId, GetMessagesEventArgs.EventsId)> _
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 Public Class GetMessagesEventArgs
     Inherits System.EventArgs
 

@@ -3,7 +3,6 @@
 ''' and Vehicles but never sets GpsError.
 ''' </summary>
 <Microsoft.VisualBasic.ComClass(GetVehiclesEventArgs.ClassId, GetVehiclesEventArgs.InterfaceId, GetVehiclesEventArgs.EventsId)> _
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 Public Class GetVehiclesEventArgs
     Inherits System.EventArgs
 

@@ -3,7 +3,6 @@
 ''' carry it back, so an async caller can tell which account a result belongs to.
 ''' </summary>
 <Microsoft.VisualBasic.ComClass(GpsAccount.ClassId, GpsAccount.InterfaceId, GpsAccount.EventsId)> _
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 Public Class GpsAccount
 #Region "COM GUIDs"
     ' These  GUIDs provide the COM identity for this class 

@@ -3,7 +3,6 @@
 ''' Source and StackTrace are only what a caller assigns.
 ''' </summary>
 <Microsoft.VisualBasic.ComClass(GpsError.ClassId, GpsError.InterfaceId, GpsError.EventsId)> _
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 Public Class GpsError
 
 #Region "COM GUIDs"

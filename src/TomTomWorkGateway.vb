@@ -532,11 +532,11 @@ Public Class TomTomWorkGateway
                     ' With Nothing as provider the current culture applies, and "/" in an exact
                     ' format stands for that culture's date separator. The second pattern uses
                     ' literal dots. If neither parses, LocationTime keeps its default.
-                    If (DateTime.TryParseExact(reportedTime, "dd/MM/yyyy HH:mm", Nothing, Globalization.DateTimeStyles.None, locTime)) Then
+                    If (DateTime.TryParseExact(reportedTime, "dd/MM/yyyy HH:mm", Nothing, System.Globalization.DateTimeStyles.None, locTime)) Then
                         .LocationTime = locTime
                     Else
                         reportedTime = cols(7).Trim(""""c)
-                        If (DateTime.TryParseExact(reportedTime, "dd.MM.yyyy HH:mm", Nothing, Globalization.DateTimeStyles.None, locTime)) Then
+                        If (DateTime.TryParseExact(reportedTime, "dd.MM.yyyy HH:mm", Nothing, System.Globalization.DateTimeStyles.None, locTime)) Then
                             .LocationTime = locTime
                         End If
                     End If

@@ -16,8 +16,7 @@ Imports System.Text.RegularExpressions
 ''' COM-visible gateway for iTrak, which answers plain-text HTTP requests with one line per
 ''' vehicle; matching lines become GpsVehicle records.
 ''' </summary>
-<Guid(ITrakGateway.ClassId), _
- ComClass(ITrakGateway.ClassId, ITrakGateway.InterfaceId, ITrakGateway.EventsId)> _
+<ComClass(ITrakGateway.ClassId, ITrakGateway.InterfaceId, ITrakGateway.EventsId)> _
 Public Class ITrakGateway
     Inherits BaseGateway
 
@@ -286,8 +285,7 @@ End Class
 ''' COM-visible gateway for Teletrac, reached through the wsTeletrac SOAP proxy; unlike iTrak it
 ''' also sends messages and jobs.
 ''' </summary>
-<Guid(TeletracGateway.ClassId), _
- ComClass(TeletracGateway.ClassId, TeletracGateway.InterfaceId, TeletracGateway.EventsId)> _
+<ComClass(TeletracGateway.ClassId, TeletracGateway.InterfaceId, TeletracGateway.EventsId)> _
 Public Class TeletracGateway
     Inherits BaseGateway
 

@@ -10,7 +10,6 @@ Imports System.Xml
 ''' same settings URL, and both read every vehicle from one XML reply.
 ''' </summary>
 <Microsoft.VisualBasic.ComClass(VehiclePathGateway.ClassId, VehiclePathGateway.InterfaceId, VehiclePathGateway.EventsId)> _
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)>
     Public Class VehiclePathGateway
         Inherits BaseGateway
 

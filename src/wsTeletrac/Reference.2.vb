@@ -1064,4 +1064,129 @@ Namespace wsTeletrac
         End Property
     End Class
     
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "2.0.50727.3053"),  _
+     System.SerializableAttribute(),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code"),  _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://xmlgateway.teletrac.net/"),  _
+     System.Xml.Serialization.XmlIncludeAttribute(GetType(TLandmarks)),  _
+     System.Xml.Serialization.XmlIncludeAttribute(GetType(TVehicles)),  _
+     System.Xml.Serialization.XmlIncludeAttribute(GetType(TMessageEvents)),  _
+     System.Runtime.InteropServices.ComVisibleAttribute(false)>  _
+    Partial Public Class TAddress
+    End Class
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053"),  _
+     System.ComponentModel.DesignerCategoryAttribute("code"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.Runtime.InteropServices.ComVisibleAttribute(false)>  _
+    Public Partial Class CheckLoginCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        '''<remarks/>
+        Public ReadOnly Property Result() As Boolean
+            Get
+                Me.RaiseExceptionIfNecessary
+                Return CType(Me.results(0),Boolean)
+            End Get
+        End Property
+    End Class
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053"),  _
+     System.ComponentModel.DesignerCategoryAttribute("code"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.Runtime.InteropServices.ComVisibleAttribute(false)>  _
+    Public Partial Class TestWebserviceCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        '''<remarks/>
+        Public ReadOnly Property Result() As String
+            Get
+                Me.RaiseExceptionIfNecessary
+                Return CType(Me.results(0),String)
+            End Get
+        End Property
+    End Class
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub CheckLoginCompletedEventHandler(ByVal sender As Object, ByVal e As CheckLoginCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub GetLandmarkDefinitionsCompletedEventHandler(ByVal sender As Object, ByVal e As GetLandmarkDefinitionsCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub AddLandmarkCompletedEventHandler(ByVal sender As Object, ByVal e As AddLandmarkCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub ClearLandmarkCompletedEventHandler(ByVal sender As Object, ByVal e As ClearLandmarkCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub ClearAllLandmarksCompletedEventHandler(ByVal sender As Object, ByVal e As ClearAllLandmarksCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub SendLocateCompletedEventHandler(ByVal sender As Object, ByVal e As SendLocateCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub SendOutboundMessageCompletedEventHandler(ByVal sender As Object, ByVal e As SendOutboundMessageCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub GetMessageEventsCompletedEventHandler(ByVal sender As Object, ByVal e As GetMessageEventsCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub GetMessageEventsByVehiclesCompletedEventHandler(ByVal sender As Object, ByVal e As GetMessageEventsByVehiclesCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub ChangeVehicleStatusCompletedEventHandler(ByVal sender As Object, ByVal e As ChangeVehicleStatusCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub GetStatusDefinitionsCompletedEventHandler(ByVal sender As Object, ByVal e As GetStatusDefinitionsCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub GetInboundCannedMessageDefinitionsCompletedEventHandler(ByVal sender As Object, ByVal e As GetInboundCannedMessageDefinitionsCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub GetOutboundCannedMessageDefinitionsCompletedEventHandler(ByVal sender As Object, ByVal e As GetOutboundCannedMessageDefinitionsCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub GetVehicleNamesCompletedEventHandler(ByVal sender As Object, ByVal e As GetVehicleNamesCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub GetVehiclesCompletedEventHandler(ByVal sender As Object, ByVal e As GetVehiclesCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.3053")>  _
+    Public Delegate Sub TestWebserviceCompletedEventHandler(ByVal sender As Object, ByVal e As TestWebserviceCompletedEventArgs)
+    
 End Namespace
