@@ -118,6 +118,7 @@ Public Class ContigoGateway
         Dim state As GpsAsyncRequestState(Of GetAllVehiclesDelegate) = CType(result.AsyncState, GpsAsyncRequestState(Of GetAllVehiclesDelegate))
         Dim client As GetAllVehiclesDelegate = state.Request
         Dim args As New GetVehiclesEventArgs()
+        args.GpsAccount = state.GpsAccount
         Try
             Dim bf As New BinaryFormatter()
             ' EndInvoke rethrows any exception from the worker, so it must run before Deserialize.

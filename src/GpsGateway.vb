@@ -187,7 +187,7 @@ Public Class GpsGateway
             With e.GpsError
                 .Message = ex.Message
                 .Source = ex.Source
-                .Source = ex.StackTrace
+                .StackTrace = ex.StackTrace
             End With
             RaiseEvent GetMessagesCompleted(Me, e)
         End Try
@@ -217,7 +217,7 @@ Public Class GpsGateway
             With e.GpsError
                 .Message = ex.Message
                 .Source = ex.Source
-                .Source = ex.StackTrace
+                .StackTrace = ex.StackTrace
             End With
             RaiseEvent GetVehiclesCompleted(Me, e)
         End Try
@@ -241,9 +241,15 @@ Public Class GpsGateway
     Private Sub pTomTomWorkGateway_GetVehiclesCompleted(ByVal sender As Object, ByVal e As GetVehiclesEventArgs) Handles pTomTomWorkGateway.GetVehiclesCompleted
         RaiseEvent GetVehiclesCompleted(sender, e)
     End Sub
+    Private Sub pContigoGateway_GetVehiclesCompleted(ByVal sender As Object, ByVal e As GetVehiclesEventArgs) Handles pContigoGateway.GetVehiclesCompleted
+        RaiseEvent GetVehiclesCompleted(sender, e)
+    End Sub
     ''' <summary>
-    ''' GetMessagesCompleted is forwarded from the TomTomWork provider only.
+    ''' GetMessagesCompleted is forwarded from the providers that read messages, Teletrac and TomTomWork.
     ''' </summary>
+    Private Sub pTeletracGateway_GetMessagesCompleted(ByVal sender As Object, ByVal e As GetMessagesEventArgs) Handles pTeletracGateway.GetMessagesCompleted
+        RaiseEvent GetMessagesCompleted(sender, e)
+    End Sub
     Private Sub pTomTomWorkGateway_GetMessagesCompleted(ByVal sender As Object, ByVal e As GetMessagesEventArgs) Handles pTomTomWorkGateway.GetMessagesCompleted
         RaiseEvent GetMessagesCompleted(sender, e)
     End Sub

@@ -452,7 +452,7 @@ Public Class TeletracGateway
                 With messagesEventArgs.GpsError
                     .Message = e.Error.Message
                     .Source = e.Error.Source
-                    .Source = e.Error.StackTrace
+                    .StackTrace = e.Error.StackTrace
                 End With
             End If
 
@@ -511,7 +511,7 @@ Public Class TeletracGateway
                 With vehiclesEventArgs.GpsError
                     .Message = e.Error.Message
                     .Source = e.Error.Source
-                    .Source = e.Error.StackTrace
+                    .StackTrace = e.Error.StackTrace
                 End With
             End If
 
@@ -535,8 +535,13 @@ Public Class TeletracGateway
                 Dim newMessage As New GpsMessage()
 
                 With newMessage
-                    Throw New NotImplementedException()
+                    .MessageId = CStr(teletracMessage.MessageID)
+                    .MessageTime = CDate(teletracMessage.EventDateTime)
+                    .VehicleId = teletracMessage.VehicleName
+                    .StatusMessage = teletracMessage.MessageData
                 End With
+
+                gpsMessages.Add(newMessage)
             Next
         End If
 
