@@ -25,7 +25,7 @@ Public Class ContigoGateway
     ''' This takes the last path segment of a vehicle's uri attribute, so uri=".../vehicles/42"
     ''' gives "42".
     ''' </summary>
-    Private Const VehicleUriRegEx As String = "(?:<vehicle(?:.*?uri="".*/(?<vehicleId>.*?)""))"
+    Private Const VehicleUriRegEx As String = "(?:<vehicle(?:.*?uri=""[^""]*/(?<vehicleId>.*?)""))"
 
     Public Sub New()
         MyBase.New()
@@ -138,9 +138,9 @@ Public Class ContigoGateway
         With vehicle
             .VehicleId = getGroupValue(matchVehicle, "vehicleId")
 
-            ' A missing tag gives an empty string, which CDbl rejects with an exception.
-            .Latitude = CDbl(getGroupValue(matchVehicle, "lat"))
-            .Longitude = CDbl(getGroupValue(matchVehicle, "lon"))
+            ' A missing tag gives an empty string, which Double.Parse rejects with an exception.
+            .Latitude = Double.Parse(getGroupValue(matchVehicle, "lat"), Globalization.CultureInfo.InvariantCulture)
+            .Longitude = Double.Parse(getGroupValue(matchVehicle, "lon"), Globalization.CultureInfo.InvariantCulture)
             ' The timestamp is in seconds since the Unix epoch, so 3600 is one hour after it. The
             ' resulting DateTime has kind Unspecified.
             .LocationTime = (New DateTime(1970, 1, 1, 0, 0, 0, 0)).AddSeconds(CDbl(getGroupValue(matchVehicle, "timestamp")))

@@ -364,14 +364,13 @@ Public Class TomTomWorkGateway
     End Sub
 
     Private Function GetUniqueOrderId(ByRef job As GpsJob, ByVal jobPrefix As String) As String
-        ' The orderid parameter is cut to 20 characters, and "&orderid=" takes 9 of them, so only
-        ' 11 characters of prefix, JobId, ReferenceId and GUID reach the service. For example,
-        ' JobId 123 with reference 45 gives "S123-45-" plus three GUID characters.
+        ' The order id is cut to 20 characters of prefix, JobId, ReferenceId and GUID. For example,
+        ' JobId 123 with reference 45 gives "S123-45-" plus twelve GUID characters.
         ' GetMessagesFromResponse splits this id on "-" and expects the prefix and JobId in part 0
-        ' and the ReferenceId in part 1. If the encoded JobId and ReferenceId together exceed 9
-        ' characters, the reference is cut short. A 10-character JobId leaves no dash at all, and
+        ' and the ReferenceId in part 1. If the encoded JobId and ReferenceId together exceed 18
+        ' characters, the reference is cut short. A 19-character JobId leaves no dash at all, and
         ' replies to that order are ignored.
-        Return String.Format("&orderid={0}{1}-{2}-{3}", jobPrefix, HttpUtility.UrlEncode(job.JobId), job.ReferenceId, Guid.NewGuid()).Substring(0, 20)
+        Return "&orderid=" & String.Format("{0}{1}-{2}-{3}", jobPrefix, HttpUtility.UrlEncode(job.JobId), job.ReferenceId, Guid.NewGuid()).Substring(0, 20)
     End Function
 
     Friend Overrides Function GetMessages(ByVal previousMessageId As String) As List(Of GpsMessage)
@@ -439,14 +438,15 @@ Public Class TomTomWorkGateway
         Try
             response = DirectCast(request.EndGetResponse(result), HttpWebResponse)
             e.Vehicles = GetVehiclesFromResponse(response).ToArray()
+        Catch ex As Exception
+            e.GpsError = New GpsError With {.Source = ex.Source, .Message = ex.Message, .StackTrace = ex.StackTrace}
         Finally
             If response IsNot Nothing Then
                 response.Close()
             End If
         End Try
 
-        ' Raised only after a response was read and parsed. An aborted request makes
-        ' EndGetResponse throw, so this event is not raised for it.
+        ' An aborted request makes EndGetResponse throw, so the event is raised with GpsError set.
         RaiseGetVehiclesCompleted(e)
     End Sub
 
@@ -461,6 +461,8 @@ Public Class TomTomWorkGateway
         Try
             response = DirectCast(request.EndGetResponse(result), HttpWebResponse)
             e.Messages = GetMessagesFromResponse(response).ToArray()
+        Catch ex As Exception
+            e.GpsError = New GpsError With {.Source = ex.Source, .Message = ex.Message, .StackTrace = ex.StackTrace}
         Finally
             If response IsNot Nothing Then
                 response.Close()
@@ -529,14 +531,13 @@ Public Class TomTomWorkGateway
                     Dim reportedTime As String
                     Dim locTime As DateTime
                     reportedTime = cols(7).Trim(""""c)
-                    ' With Nothing as provider the current culture applies, and "/" in an exact
-                    ' format stands for that culture's date separator. The second pattern uses
-                    ' literal dots. If neither parses, LocationTime keeps its default.
-                    If (DateTime.TryParseExact(reportedTime, "dd/MM/yyyy HH:mm", Nothing, System.Globalization.DateTimeStyles.None, locTime)) Then
+                    ' With the invariant culture "/" and ":" in an exact format stand for themselves.
+                    ' The second pattern uses dots. If neither parses, LocationTime keeps its default.
+                    If (DateTime.TryParseExact(reportedTime, "dd/MM/yyyy HH:mm", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, locTime)) Then
                         .LocationTime = locTime
                     Else
                         reportedTime = cols(7).Trim(""""c)
-                        If (DateTime.TryParseExact(reportedTime, "dd.MM.yyyy HH:mm", Nothing, System.Globalization.DateTimeStyles.None, locTime)) Then
+                        If (DateTime.TryParseExact(reportedTime, "dd.MM.yyyy HH:mm", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, locTime)) Then
                             .LocationTime = locTime
                         End If
                     End If
@@ -731,7 +732,7 @@ Public Class TomTomWorkGateway
             ' Worked example: 51°30'26,4"" N gives (30 × 60 + 26.4) / 3600 + 51 = 51.507333. W and
             ' S make the result negative. Input that matches neither pattern returns 0.
             coordDec = Convert.ToInt16(dmsMatch.Groups("min").Value) * 60
-            coordDec = coordDec + Convert.ToDecimal(dmsMatch.Groups("sec").Value & "." & dmsMatch.Groups("sub").Value)
+            coordDec = coordDec + Convert.ToDecimal(dmsMatch.Groups("sec").Value & "." & dmsMatch.Groups("sub").Value, System.Globalization.CultureInfo.InvariantCulture)
             coordDec = CDbl(coordDec / 3600)
             coordDec = coordDec + Convert.ToInt16(dmsMatch.Groups("deg").Value)
             If (dmsMatch.Groups("dir").Value.ToUpper = "W") OrElse (dmsMatch.Groups("dir").Value.ToUpper = "S") Then

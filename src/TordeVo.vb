@@ -167,7 +167,7 @@ Public Class ITrakGateway
 #Region "GetResponseComplete"
     ''' <summary>
     ''' Runs when the response arrives or the request is aborted. GetVehiclesCompleted is raised
-    ''' only after the body was read and parsed.
+    ''' after the body was read and parsed, or with GpsError set when that failed.
     ''' </summary>
     Private Sub GetResponseComplete(ByVal result As IAsyncResult)
         Dim gpsRequestState As GpsAsyncRequestState(Of HttpWebRequest) = DirectCast(result.AsyncState, GpsAsyncRequestState(Of HttpWebRequest))
@@ -185,6 +185,8 @@ Public Class ITrakGateway
 
             'get vehicles
             e.Vehicles = GetVehiclesFromResponse(gpsResponse).ToArray()
+        Catch ex As Exception
+            e.GpsError = New GpsError With {.Source = ex.Source, .Message = ex.Message, .StackTrace = ex.StackTrace}
         Finally
             If gpsResponse IsNot Nothing Then
                 gpsResponse.Close()
@@ -235,8 +237,8 @@ Public Class ITrakGateway
 
                 With vehicle
                     .VehicleId = result.Groups("vehicleId").Value
-                    .Latitude = CType(result.Groups("lat").Value, Double)
-                    .Longitude = CType(result.Groups("lon").Value, Double)
+                    .Latitude = Double.Parse(result.Groups("lat").Value, Globalization.CultureInfo.InvariantCulture)
+                    .Longitude = Double.Parse(result.Groups("lon").Value, Globalization.CultureInfo.InvariantCulture)
 
                     'convert speed from kph to mph
                     Dim speed As Integer

@@ -158,8 +158,8 @@ Imports System.Xml
 
         End Sub
         ''' <summary>
-        ''' If EndGetRequestStream or GetResponse throws, the exception leaves this method and
-        ''' RaiseGetVehiclesCompleted is not reached.
+        ''' If EndGetRequestStream or GetResponse throws, RaiseGetVehiclesCompleted is called with
+        ''' GpsError set.
         ''' </summary>
         Private Sub GetRequestStreamComplete(ByVal result As IAsyncResult)
             ' Write bytes to request stream
@@ -174,7 +174,10 @@ Imports System.Xml
             Try
                 stream = request.EndGetRequestStream(result)
                 stream.Write(byteData, 0, byteData.Length)
-
+            Catch ex As Exception
+                gvea.GpsError = New GpsError With {.Source = ex.Source, .Message = ex.Message, .StackTrace = ex.StackTrace}
+                RaiseGetVehiclesCompleted(gvea)
+                Return
             Finally
                 If stream IsNot Nothing Then stream.Close()
             End Try
@@ -187,6 +190,8 @@ Imports System.Xml
                 ' The event args hold an array rather than a List(Of T), because generic types are
                 ' not visible to COM clients.
                 gvea.Vehicles = GetVehiclesFromResponse(response).ToArray
+            Catch ex As Exception
+                gvea.GpsError = New GpsError With {.Source = ex.Source, .Message = ex.Message, .StackTrace = ex.StackTrace}
             Finally
                 If response IsNot Nothing Then response.Close()
             End Try
@@ -231,8 +236,8 @@ Imports System.Xml
                         Dim vehicle As New GpsVehicle
                         With vehicle
                             .VehicleId = vehicleNode.Attributes("serial").Value
-                            .Latitude = vehicleNode.Attributes("lat").Value
-                            .Longitude = vehicleNode.Attributes("lng").Value
+                            .Latitude = Double.Parse(vehicleNode.Attributes("lat").Value, System.Globalization.CultureInfo.InvariantCulture)
+                            .Longitude = Double.Parse(vehicleNode.Attributes("lng").Value, System.Globalization.CultureInfo.InvariantCulture)
                             .Speed = vehicleNode.Attributes("speed").Value
                             ' The heading is read only for a moving vehicle. At zero or negative
                             ' speed, Direction keeps its default.

@@ -324,16 +324,15 @@ Public Class GpsProviderServer
 
 #Region "Contigo"
     ''' <summary>
-    ''' contigo/&lt;account&gt;/&lt;fleet&gt;/vehicles lists the vehicles' uris, a line each;
+    ''' contigo/&lt;account&gt;/&lt;fleet&gt;/vehicles lists the vehicles' uris, all on one line;
     ''' contigo/&lt;account&gt;/&lt;fleet&gt;/vehicles/&lt;id&gt; gives one vehicle, or Nothing for an
     ''' unknown id.
     ''' </summary>
     Private Function Contigo(ByVal path As String(), ByVal url As Uri) As String
         If path.Length = 4 Then
             Dim body As New StringBuilder("<vehicles>")
-            body.AppendLine()
             For Each v As String() In _vehicles
-                body.AppendFormat("<vehicle uri=""{0}/{1}""/>", url.GetLeftPart(UriPartial.Path).TrimEnd("/"c), v(1)).AppendLine()
+                body.AppendFormat("<vehicle uri=""{0}/{1}""/>", url.GetLeftPart(UriPartial.Path).TrimEnd("/"c), v(1))
             Next
             Return body.Append("</vehicles>").ToString()
         End If

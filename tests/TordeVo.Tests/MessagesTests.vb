@@ -1,5 +1,4 @@
 Imports System.Text.RegularExpressions
-Imports System.Threading
 Imports TordeVo
 Imports Xunit
 
@@ -58,7 +57,7 @@ Public Class MessagesTests
 
         Dim lines = ReceivedLines("Service call")
         Assert.Single(lines)
-        Assert.Matches("^TomTom sendDestinationOrderExtern for vehicle 101: orderid=S77-12-\w{4}; ordertype=1; ordertext=Service call; contact=Ann; contacttel=555-0100; longitude=-127500; latitude=51507333; street=1 High St; city=London; zip=EC1; country=UK$", lines(0))
+        Assert.Matches("^TomTom sendDestinationOrderExtern for vehicle 101: orderid=S77-12-[\w-]{13}; ordertype=1; ordertext=Service call; contact=Ann; contacttel=555-0100; longitude=-127500; latitude=51507333; street=1 High St; city=London; zip=EC1; country=UK$", lines(0))
     End Sub
 
     <Fact>
@@ -67,8 +66,8 @@ Public Class MessagesTests
 
         Dim lines = ReceivedLines("Tow to garage")
         Assert.Equal(2, lines.Length)
-        Assert.Matches("^TomTom sendDestinationOrderExtern for vehicle 101: orderid=I77-12-\w{4}; ordertype=2; ordertext=Tow to garage; contact=Ann; contacttel=555-0100; longitude=-127500; latitude=51507333; street=1 High St; city=London; zip=EC1; country=UK$", lines(0))
-        Assert.Matches("^TomTom sendDestinationOrderExtern for vehicle 101: orderid=D77-12-\w{4}; ordertype=3; ordertext=Tow to garage; contact=Ann; contacttel=555-0100; longitude=-120000; latitude=51500000; street=N/A; city=London; zip=EC2; country=UK$", lines(1))
+        Assert.Matches("^TomTom sendDestinationOrderExtern for vehicle 101: orderid=I77-12-[\w-]{13}; ordertype=2; ordertext=Tow to garage; contact=Ann; contacttel=555-0100; longitude=-127500; latitude=51507333; street=1 High St; city=London; zip=EC1; country=UK$", lines(0))
+        Assert.Matches("^TomTom sendDestinationOrderExtern for vehicle 101: orderid=D77-12-[\w-]{13}; ordertype=3; ordertext=Tow to garage; contact=Ann; contacttel=555-0100; longitude=-120000; latitude=51500000; street=N/A; city=London; zip=EC2; country=UK$", lines(1))
     End Sub
 
     <Fact>
@@ -109,20 +108,24 @@ Public Class MessagesTests
     <InlineData(5, 4)>
     Public Sub GetMessagesAsyncRaisesTheMessagesWithTheAccount(ByVal gatewayId As Integer, ByVal count As Integer)
         Dim gateway = ProvidersFixture.Gateway(gatewayId)
-        Dim completed As GetMessagesEventArgs = Nothing
-        Dim done As New ManualResetEventSlim()
-        AddHandler gateway.GetMessagesCompleted, Sub(sender, e)
-                                                     completed = e
-                                                     done.Set()
-                                                 End Sub
-
-        gateway.GetMessagesAsync("")
-
-        Assert.True(done.Wait(TimeSpan.FromSeconds(10)))
+        Dim completed = ProvidersFixture.Completed(Of GetMessagesEventArgs)(Sub(handler)
+                                                                        AddHandler gateway.GetMessagesCompleted, Sub(sender, e) handler(sender, e)
+                                                                        gateway.GetMessagesAsync("")
+                                                                    End Sub)
         Assert.Null(completed.GpsError)
         Assert.Same(gateway.GpsAccount, completed.GpsAccount)
         Assert.Equal(count, completed.Messages.Length)
         Assert.Equal("Send ETA 15 min", completed.Messages(0).StatusMessage)
+    End Sub
+
+    <Fact>
+    Public Sub TomTomsGetMessagesAsyncRaisesAServersErrorStatusAsTheGpsError()
+        Dim gateway = ProvidersFixture.Gateway(5)
+        Dim completed = ProvidersFixture.Completed(Of GetMessagesEventArgs)(Sub(handler)
+                                                                        AddHandler gateway.GetMessagesCompleted, Sub(sender, e) handler(sender, e)
+                                                                        ProvidersFixture.WithSetting("TomTomWorkUrl", "http://localhost:8301/missing", Sub() gateway.GetMessagesAsync(""))
+                                                                    End Sub)
+        Assert.Contains("(404)", completed.GpsError.Message)
     End Sub
 
 End Class

@@ -32,6 +32,24 @@ Public Class VehiclesTests
     End Sub
 
     <Theory>
+    <InlineData(3)>
+    <InlineData(4)>
+    <InlineData(5)>
+    <InlineData(6)>
+    Public Sub GetVehiclesReadsTheServersDottedNumbersUnderACommaCulture(ByVal gatewayId As Integer)
+        Dim culture = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim moving = ProvidersFixture.Gateway(gatewayId).GetVehicles()(0)
+            Assert.Equal(51.507333, moving.Latitude, 4)
+            Assert.Equal(-0.1275, moving.Longitude, 4)
+            Assert.InRange(moving.LocationTime, New DateTime(2026, 12, 1, 9, 30, 0), New DateTime(2026, 12, 1, 9, 30, 15))
+        Finally
+            Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Theory>
     <InlineData(1, "Invalid VehicleId or AccountId")>
     <InlineData(2, "Invalid VehicleId")>
     <InlineData(3, "Invalid VehicleId or AccountId")>
@@ -68,19 +86,27 @@ Public Class VehiclesTests
     <InlineData(6)>
     Public Sub GetVehiclesAsyncRaisesTheFleetWithTheAccount(ByVal gatewayId As Integer)
         Dim gateway = ProvidersFixture.Gateway(gatewayId)
-        Dim completed As GetVehiclesEventArgs = Nothing
-        Dim done As New ManualResetEventSlim()
-        AddHandler gateway.GetVehiclesCompleted, Sub(sender, e)
-                                                     completed = e
-                                                     done.Set()
-                                                 End Sub
-
-        gateway.GetVehiclesAsync()
-
-        Assert.True(done.Wait(TimeSpan.FromSeconds(10)))
+        Dim completed = ProvidersFixture.Completed(Of GetVehiclesEventArgs)(Sub(handler)
+                                                                        AddHandler gateway.GetVehiclesCompleted, Sub(sender, e) handler(sender, e)
+                                                                        gateway.GetVehiclesAsync()
+                                                                    End Sub)
         Assert.Null(completed.GpsError)
         Assert.Same(gateway.GpsAccount, completed.GpsAccount)
         Assert.Equal({"101", "102"}, completed.Vehicles.Select(Function(v) v.VehicleId))
+    End Sub
+
+    <Theory>
+    <InlineData(3, "VehiclePathGetAllVehiclesUrl")>
+    <InlineData(4, "ITrakUrl")>
+    <InlineData(5, "TomTomWorkUrl")>
+    Public Sub GetVehiclesAsyncRaisesAServersErrorStatusAsTheGpsError(ByVal gatewayId As Integer, ByVal urlSetting As String)
+        Dim gateway = ProvidersFixture.Gateway(gatewayId)
+        Dim completed = ProvidersFixture.Completed(Of GetVehiclesEventArgs)(Sub(handler)
+                                                                        AddHandler gateway.GetVehiclesCompleted, Sub(sender, e) handler(sender, e)
+                                                                        ProvidersFixture.WithSetting(urlSetting, "http://localhost:8301/missing", Sub() gateway.GetVehiclesAsync())
+                                                                    End Sub)
+        Assert.Contains("(404)", completed.GpsError.Message)
+        Assert.Same(gateway.GpsAccount, completed.GpsAccount)
     End Sub
 
 End Class
