@@ -73,32 +73,32 @@ Public Class GpsGateway
             Dim gateway As BaseGateway = Nothing
 
             Select Case Me.GpsAccount.GatewayId
-                Case 1
+                Case C3Gateway.C3GatewayId
                     If (pC3Gateway Is Nothing) Then
                         pC3Gateway = New C3Gateway()
                     End If
                     gateway = pC3Gateway
-                Case 2
+                Case TeletracGateway.TeletracGatewayId
                     If (pTeletracGateway Is Nothing) Then
                         pTeletracGateway = New TeletracGateway()
                     End If
                     gateway = pTeletracGateway
-                Case 3
+                Case VehiclePathGateway.VehiclePathGatewayId
                     If (pVehiclePathGateway Is Nothing) Then
                         pVehiclePathGateway = New VehiclePathGateway()
                     End If
                     gateway = pVehiclePathGateway
-                Case 4
+                Case ITrakGateway.ITrakGatewayId
                     If (pITrakGateway Is Nothing) Then
                         pITrakGateway = New ITrakGateway()
                     End If
                     gateway = pITrakGateway
-                Case 5
+                Case TomTomWorkGateway.TomTomWorkGatewayId
                     If pTomTomWorkGateway Is Nothing Then
                         pTomTomWorkGateway = New TomTomWorkGateway()
                     End If
                     gateway = pTomTomWorkGateway
-                Case 6
+                Case ContigoGateway.ContigoGatewayId
                     If pContigoGateway Is Nothing Then
                         pContigoGateway = New ContigoGateway()
                     End If

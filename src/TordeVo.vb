@@ -51,8 +51,7 @@ Public Class ITrakGateway
 #Region "Public Properties"
     Public Overrides ReadOnly Property GatewayId() As Integer
         Get
-            ' Returns the same value as ITrakGatewayId; the two must stay equal.
-            Return 4
+            Return ITrakGatewayId
         End Get
     End Property
 
@@ -321,8 +320,7 @@ Public Class TeletracGateway
 #Region "Public Properties"
     Public Overrides ReadOnly Property GatewayId() As Integer
         Get
-            ' Returns the same value as TeletracGatewayId; the two must stay equal.
-            Return 2
+            Return TeletracGatewayId
         End Get
     End Property
 
