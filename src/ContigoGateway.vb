@@ -116,14 +116,14 @@ Public Class ContigoGateway
 
     Private Sub getVehiclesAsyncCompleted(ByVal result As IAsyncResult)
         Dim state As GpsAsyncRequestState(Of GetAllVehiclesDelegate) = CType(result.AsyncState, GpsAsyncRequestState(Of GetAllVehiclesDelegate))
-        Dim client As GetAllVehiclesDelegate = state.Request
+        Dim del As GetAllVehiclesDelegate = state.Request
         Dim args As New GetVehiclesEventArgs()
         args.GpsAccount = state.GpsAccount
         Try
             Dim bf As New BinaryFormatter()
             ' EndInvoke rethrows any exception from the worker, so it must run before Deserialize.
             ' ByteData is set only when the worker succeeds.
-            client.EndInvoke(state, result)
+            del.EndInvoke(state, result)
             args.Vehicles = CType(bf.Deserialize(New MemoryStream(state.ByteData)), GpsVehicle())
         Catch ex As Exception
             args.GpsError = New GpsError With {.Source = ex.Source, .Message = ex.Message, .StackTrace = ex.StackTrace}

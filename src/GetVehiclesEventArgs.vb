@@ -1,6 +1,6 @@
 ''' <summary>
-''' Payload for the completed vehicle fetch. The async path in VehiclePathGateway sets GpsAccount
-''' and Vehicles but never sets GpsError.
+''' Payload for the completed vehicle fetch. GpsAccount is the account the request was made for,
+''' and GpsError is set when the fetch failed.
 ''' </summary>
 <Microsoft.VisualBasic.ComClass(GetVehiclesEventArgs.ClassId, GetVehiclesEventArgs.InterfaceId, GetVehiclesEventArgs.EventsId)> _
 Public Class GetVehiclesEventArgs

@@ -536,7 +536,6 @@ Public Class TomTomWorkGateway
                     If (DateTime.TryParseExact(reportedTime, "dd/MM/yyyy HH:mm", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, locTime)) Then
                         .LocationTime = locTime
                     Else
-                        reportedTime = cols(7).Trim(""""c)
                         If (DateTime.TryParseExact(reportedTime, "dd.MM.yyyy HH:mm", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, locTime)) Then
                             .LocationTime = locTime
                         End If
@@ -733,7 +732,7 @@ Public Class TomTomWorkGateway
             ' S make the result negative. Input that matches neither pattern returns 0.
             coordDec = Convert.ToInt16(dmsMatch.Groups("min").Value) * 60
             coordDec = coordDec + Convert.ToDecimal(dmsMatch.Groups("sec").Value & "." & dmsMatch.Groups("sub").Value, System.Globalization.CultureInfo.InvariantCulture)
-            coordDec = CDbl(coordDec / 3600)
+            coordDec = coordDec / 3600
             coordDec = coordDec + Convert.ToInt16(dmsMatch.Groups("deg").Value)
             If (dmsMatch.Groups("dir").Value.ToUpper = "W") OrElse (dmsMatch.Groups("dir").Value.ToUpper = "S") Then
                 coordDec = coordDec * -1
